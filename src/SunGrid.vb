@@ -176,6 +176,11 @@ Public Class SunGrid
             ' Any later repaint (slider, resize) draws without the marker.
             show_location = 0
         End If
+        tp.Dispose()
+        font.Dispose()
+        solid.Dispose()
+        strformat.Dispose()
+        g.Dispose()
     End Sub
 
     Private Sub visibility_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles visibility.Scroll
@@ -208,11 +213,11 @@ Public Class SunGrid
     End Sub
 
     Private Sub grid_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grid.MouseClick
-        Dim x0 As Integer, y0 As Integer, z0 As Integer
+        Dim x0 As Integer, y0 As Integer, z0 As Double
         x0 = Convert.ToInt32(grid.Width / 2)
         y0 = Convert.ToInt32(grid.Height / 2)
         ' Same radius the paint uses, so only clicks on the disk set the flag.
-        z0 = Min(x0, y0) - 5
+        z0 = 0.5 * Min(grid.Width, grid.Height) - 5
         location_x = e.X
         location_y = e.Y
         location_r = Convert.ToInt32(Sqrt((location_x - x0) ^ 2 + (y0 - location_y) ^ 2))

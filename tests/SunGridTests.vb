@@ -143,6 +143,13 @@ Public Class SunGridTests
             shot = Shoot(form)
             Assert.False(IsRed(shot.GetPixel(cx + 4, cy + 4)), "cross off the disk")
             Assert.Equal(0, RedCount(shot, New Rectangle(shot.Width - 100, shot.Height - 40, 80, 30)))
+
+            ' At an odd height the drawn radius ends in a half, and a click half a pixel past it
+            ' is off the disk as well.
+            form.ClientSize = New Size(form.ClientSize.Width, form.ClientSize.Height - grid.Height + (grid.Height \ 4) * 4 - 1)
+            Click(form, grid.Width \ 2, 5)
+            shot = Shoot(form)
+            Assert.Equal(0, RedCount(shot, New Rectangle(shot.Width - 100, shot.Height - 40, 80, 30)))
         End Using
     End Sub
 
