@@ -12,7 +12,7 @@ Public Class SunGrid
     ''' </summary>
     Dim show_location As Byte, location_x As Integer, location_y As Integer, location_r As Integer
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SunGrid_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pi = 3.141592563
         bb0 = 0
         ppp = 0
