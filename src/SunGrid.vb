@@ -3,9 +3,9 @@ Imports System.Drawing.Drawing2D
 
 Public Class SunGrid
     ''' <summary>
-    ''' bb0 and ppp hold the tilt and rotation angles in radians, both set from their sliders.
+    ''' b0 and p hold the tilt and rotation angles in radians, both set from their sliders.
     ''' </summary>
-    Dim pi As Double, bb0 As Double, ppp As Double, thick As Single, clarity As Double
+    Dim pi As Double, b0 As Double, p As Double, thick As Single, clarity As Double
     ''' <summary>
     ''' show_location is a one-shot flag: a click inside the disk sets it, and the next paint clears
     ''' it.
@@ -14,8 +14,8 @@ Public Class SunGrid
 
     Private Sub SunGrid_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pi = 3.141592563
-        bb0 = 0
-        ppp = 0
+        b0 = 0
+        p = 0
         ' Pen width starts at 1 whatever the thickness slider shows, until that slider is first
         ' moved.
         thick = 1
@@ -65,10 +65,10 @@ Public Class SunGrid
 
         ' cx and cy are reused from here as rotation and tilt terms, so the circle size must be
         ' computed before this.
-        cz = Sin(bb0)
-        cy = Cos(bb0)
-        cx = Sin(ppp)
-        cw = Cos(ppp)
+        cz = Sin(b0)
+        cy = Cos(b0)
+        cx = Sin(p)
+        cw = Cos(p)
         ' Steps are in radians: pi/18 is 10 degrees and 2*pi/200 is 1.8 degrees.
         LatStepDeg = pi / Convert.ToDouble(LatSteps)
         LonStepDeg = 2 * pi / Convert.ToDouble(LonSteps)
@@ -90,10 +90,10 @@ Public Class SunGrid
                 XPlaneOld = r * SinThetaLat * CosThetaLon
                 YPlaneOld = r * Sin(lon1)
                 ZPlaneOld = r * CosThetaLat * CosThetaLon
-                ' Tilts the sphere about the screen X axis by bb0.
+                ' Tilts the sphere about the screen X axis by b0.
                 YPlane = YPlaneOld * cy - ZPlaneOld * cz
                 ZPlane = YPlaneOld * cz + ZPlaneOld * cy
-                ' Turns by ppp in the screen plane, then moves to the panel centre with screen Y
+                ' Turns by p in the screen plane, then moves to the panel centre with screen Y
                 ' pointing down.
                 XPlane = Convert.ToDouble(Width) / 2 + (XPlaneOld * cw - YPlane * cx)
                 YPlane = Convert.ToDouble(Height) / 2 - (XPlaneOld * cx + YPlane * cw)
@@ -144,8 +144,8 @@ Public Class SunGrid
         strformat = New System.Drawing.StringFormat
         solid = New System.Drawing.SolidBrush(Color.Red)
         ' Rounds to tenths; with the same pi on both sides, slider value 125 shows 12.5.
-        LonDeg = Convert.ToSingle(Convert.ToInt32(1800 * ppp / pi)) / 10
-        LatDeg = Convert.ToSingle(Convert.ToInt32(1800 * bb0 / pi)) / 10
+        LonDeg = Convert.ToSingle(Convert.ToInt32(1800 * p / pi)) / 10
+        LatDeg = Convert.ToSingle(Convert.ToInt32(1800 * b0 / pi)) / 10
         g.DrawString("P     = " & Convert.ToString(LonDeg), font, solid, 20, Height - 25, strformat)
         g.DrawString("Bo   = " & Convert.ToString(LatDeg), font, solid, 20, Height - 40, strformat)
         g.DrawString("Jane Doe 2012", font, solid, 5, 5, strformat)
@@ -193,7 +193,7 @@ Public Class SunGrid
     Private Sub rotation_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles rotation.Scroll
         ' Slider units are tenths of a degree: +/-300 is +/-30 degrees, and the tilt's +/-80 is
         ' +/-8 degrees.
-        ppp = pi * Convert.ToDouble(sender.Value) / 1800
+        p = pi * Convert.ToDouble(sender.Value) / 1800
         grid.Refresh()
     End Sub
 
@@ -204,7 +204,7 @@ Public Class SunGrid
     End Sub
 
     Private Sub tilt_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles tilt.Scroll
-        bb0 = pi * Convert.ToDouble(sender.Value) / 1800
+        b0 = pi * Convert.ToDouble(sender.Value) / 1800
         grid.Refresh()
     End Sub
 
