@@ -33,9 +33,9 @@ Public Class SunGrid
         Dim ThetaLat As Double, ThetaLon As Double, CosThetaLat As Double, SinThetaLat As Double
         Dim CosThetaLon As Double
         Dim lat1 As Double, lon1 As Double, r As Double, cx As Double, cy As Double, cz As Double, cw As Double
-        Dim LatStepDeg As Double, LonStepDeg As Double, LonDeg As Single, LatDeg As Single
-        Dim xc As Integer, yc As Integer, Lon As Double, Lat As Double, Lon1old As Double, Lat1old As Double, zz As Double
-        Dim Height As Integer, Width As Integer, ds As Integer, dh As Integer
+        Dim LatStepRad As Double, LonStepRad As Double, LonDeg As Single, LatDeg As Single
+        Dim xc As Integer, yc As Integer, Lon As Double, Lat As Double, XPlanePrev As Double, YPlanePrev As Double, zz As Double
+        Dim Height As Integer, Width As Integer, y0 As Integer, x0 As Integer
         Dim g As System.Drawing.Graphics
         Dim tp As System.Drawing.Pen
         Dim rect As System.Drawing.Rectangle
@@ -49,8 +49,8 @@ Public Class SunGrid
         Latstep = LatSteps / 2
         Width = Convert.ToInt32(grid.Width)
         Height = Convert.ToInt32(grid.Height)
-        dh = Convert.ToInt32(grid.Width / 2)
-        ds = Convert.ToInt32(grid.Height / 2)
+        x0 = Convert.ToInt32(grid.Width / 2)
+        y0 = Convert.ToInt32(grid.Height / 2)
         ' For a 524x502 panel: side 502, circle diameter 492, radius 246.
         cx = Convert.ToDouble(Min(Height, Width))
         cy = cx - 10
@@ -59,7 +59,7 @@ Public Class SunGrid
         gridxr = Convert.ToInt32(r)
         g = grid.CreateGraphics()
         tp = New System.Drawing.Pen(Color.Red, thick)
-        rect = New Rectangle(dh - gridxr, ds - gridxr, gridxc, gridxc)
+        rect = New Rectangle(x0 - gridxr, y0 - gridxr, gridxc, gridxc)
         g.SmoothingMode = SmoothingMode.AntiAlias
         g.DrawEllipse(tp, rect)
 
@@ -70,20 +70,20 @@ Public Class SunGrid
         cx = Sin(p)
         cw = Cos(p)
         ' Steps are in radians: pi/18 is 10 degrees and 2*pi/200 is 1.8 degrees.
-        LatStepDeg = pi / Convert.ToDouble(LatSteps)
-        LonStepDeg = 2 * pi / Convert.ToDouble(LonSteps)
+        LatStepRad = pi / Convert.ToDouble(LatSteps)
+        LonStepRad = 2 * pi / Convert.ToDouble(LonSteps)
 
-        Lon1old = 0
-        Lat1old = 0
+        XPlanePrev = 0
+        YPlanePrev = 0
         ' Zero here keeps the first point from joining a line to an earlier one.
         ZPlanePrev = 0
         For j = 1 To LatSteps
             ' j = 1..18 gives -90 to +80 degrees; k = 1..200 gives -180 to +178.2 degrees.
-            lat1 = LatStepDeg * Convert.ToDouble(j - Latstep - 1)
+            lat1 = LatStepRad * Convert.ToDouble(j - Latstep - 1)
             CosThetaLat = Cos(lat1)
             SinThetaLat = Sin(lat1)
             For k = 1 To LonSteps
-                lon1 = LonStepDeg * Convert.ToDouble(k - Lonstep - 1)
+                lon1 = LonStepRad * Convert.ToDouble(k - Lonstep - 1)
                 CosThetaLon = Cos(lon1)
                 ' For fixed lat1 these points form a great circle through the Y axis, so this loop
                 ' draws the meridians.
@@ -101,28 +101,27 @@ Public Class SunGrid
                 ' the viewer.
                 If (k > 0 And ZPlane > 0) Then
                     If (ZPlanePrev > 0) Then
-                        g.DrawLine(tp, Convert.ToInt32(Lon1old), Convert.ToInt32(Lat1old), Convert.ToInt32(XPlane), Convert.ToInt32(YPlane))
+                        g.DrawLine(tp, Convert.ToInt32(XPlanePrev), Convert.ToInt32(YPlanePrev), Convert.ToInt32(XPlane), Convert.ToInt32(YPlane))
                     End If
                 End If
-                Lon1old = XPlane
-                Lat1old = YPlane
+                XPlanePrev = XPlane
+                YPlanePrev = YPlane
                 ZPlanePrev = ZPlane
             Next
         Next
 
-        LatStepDeg = pi / Convert.ToDouble(LatSteps)
-        LonStepDeg = 2 * pi / Convert.ToDouble(LonSteps)
+        LatStepRad = pi / Convert.ToDouble(LatSteps)
+        LonStepRad = 2 * pi / Convert.ToDouble(LonSteps)
         For j = 1 To LatSteps
-            ThetaLat = LatStepDeg * Convert.ToDouble(j - Latstep - 1)
-            ' Names are swapped here: CosThetaLat holds the sine, so Y is the height along the
-            ' pole and this loop draws the parallels.
-            CosThetaLat = Sin(ThetaLat)
-            SinThetaLat = Cos(ThetaLat)
+            ThetaLat = LatStepRad * Convert.ToDouble(j - Latstep - 1)
+            ' Y is the height along the pole, so this loop draws the parallels.
+            SinThetaLat = Sin(ThetaLat)
+            CosThetaLat = Cos(ThetaLat)
             For k = 1 To LonSteps
-                ThetaLon = LonStepDeg * Convert.ToDouble(k - Lonstep - 1)
-                XPlaneOld = r * SinThetaLat * Sin(ThetaLon)
-                YPlaneOld = r * CosThetaLat
-                ZPlaneOld = r * SinThetaLat * Cos(ThetaLon)
+                ThetaLon = LonStepRad * Convert.ToDouble(k - Lonstep - 1)
+                XPlaneOld = r * CosThetaLat * Sin(ThetaLon)
+                YPlaneOld = r * SinThetaLat
+                ZPlaneOld = r * CosThetaLat * Cos(ThetaLon)
                 YPlane = YPlaneOld * cy - ZPlaneOld * cz
                 ZPlane = YPlaneOld * cz + ZPlaneOld * cy
                 XPlane = Convert.ToDouble(Width) / 2 + (XPlaneOld * cw - YPlane * cx)
@@ -130,11 +129,11 @@ Public Class SunGrid
 
                 If (k > 0 And ZPlane > 0) Then
                     If (ZPlanePrev > 0) Then
-                        g.DrawLine(tp, Convert.ToInt32(Lon1old), Convert.ToInt32(Lat1old), Convert.ToInt32(XPlane), Convert.ToInt32(YPlane))
+                        g.DrawLine(tp, Convert.ToInt32(XPlanePrev), Convert.ToInt32(YPlanePrev), Convert.ToInt32(XPlane), Convert.ToInt32(YPlane))
                     End If
                 End If
-                Lon1old = XPlane
-                Lat1old = YPlane
+                XPlanePrev = XPlane
+                YPlanePrev = YPlane
                 ZPlanePrev = ZPlane
             Next
         Next
@@ -151,8 +150,8 @@ Public Class SunGrid
         g.DrawString("Jane Doe 2012", font, solid, 5, 5, strformat)
 
         If (show_location > 0) Then
-            xc = location_x - dh
-            yc = ds - location_y
+            xc = location_x - x0
+            yc = y0 - location_y
             ' The click handler allows only location_r <= radius, so this is the depth on the
             ' visible hemisphere.
             zz = Sqrt(r ^ 2 - location_r ^ 2)
