@@ -47,12 +47,12 @@ Public Class SunGrid
 
         Lonstep = LonSteps / 2
         Latstep = LatSteps / 2
-        Width = Convert.ToInt32(grid.Width)
-        Height = Convert.ToInt32(grid.Height)
+        Width = grid.Width
+        Height = grid.Height
         x0 = Convert.ToInt32(grid.Width / 2)
         y0 = Convert.ToInt32(grid.Height / 2)
         ' For a 524x502 panel: side 502, circle diameter 492, radius 246.
-        cx = Convert.ToDouble(Min(Height, Width))
+        cx = Min(Height, Width)
         cy = cx - 10
         r = 0.5 * cx - 5
         gridxc = Convert.ToInt32(cy)
@@ -70,8 +70,8 @@ Public Class SunGrid
         cx = Sin(p)
         cw = Cos(p)
         ' Steps are in radians: pi/18 is 10 degrees and 2*pi/200 is 1.8 degrees.
-        LatStepRad = pi / Convert.ToDouble(LatSteps)
-        LonStepRad = 2 * pi / Convert.ToDouble(LonSteps)
+        LatStepRad = pi / LatSteps
+        LonStepRad = 2 * pi / LonSteps
 
         XPlanePrev = 0
         YPlanePrev = 0
@@ -79,11 +79,11 @@ Public Class SunGrid
         ZPlanePrev = 0
         For j = 1 To LatSteps
             ' j = 1..18 gives -90 to +80 degrees; k = 1..200 gives -180 to +178.2 degrees.
-            lat1 = LatStepRad * Convert.ToDouble(j - Latstep - 1)
+            lat1 = LatStepRad * (j - Latstep - 1)
             CosThetaLat = Cos(lat1)
             SinThetaLat = Sin(lat1)
             For k = 1 To LonSteps
-                lon1 = LonStepRad * Convert.ToDouble(k - Lonstep - 1)
+                lon1 = LonStepRad * (k - Lonstep - 1)
                 CosThetaLon = Cos(lon1)
                 ' For fixed lat1 these points form a great circle through the Y axis, so this loop
                 ' draws the meridians.
@@ -95,8 +95,8 @@ Public Class SunGrid
                 ZPlane = YPlaneOld * cz + ZPlaneOld * cy
                 ' Turns by p in the screen plane, then moves to the panel centre with screen Y
                 ' pointing down.
-                XPlane = Convert.ToDouble(Width) / 2 + (XPlaneOld * cw - YPlane * cx)
-                YPlane = Convert.ToDouble(Height) / 2 - (XPlaneOld * cx + YPlane * cw)
+                XPlane = Width / 2 + (XPlaneOld * cw - YPlane * cx)
+                YPlane = Height / 2 - (XPlaneOld * cx + YPlane * cw)
                 ' A segment is drawn only when both ends have ZPlane > 0, the hemisphere facing
                 ' the viewer.
                 If (k > 0 And ZPlane > 0) Then
@@ -110,22 +110,20 @@ Public Class SunGrid
             Next
         Next
 
-        LatStepRad = pi / Convert.ToDouble(LatSteps)
-        LonStepRad = 2 * pi / Convert.ToDouble(LonSteps)
         For j = 1 To LatSteps
-            ThetaLat = LatStepRad * Convert.ToDouble(j - Latstep - 1)
+            ThetaLat = LatStepRad * (j - Latstep - 1)
             ' Y is the height along the pole, so this loop draws the parallels.
             SinThetaLat = Sin(ThetaLat)
             CosThetaLat = Cos(ThetaLat)
             For k = 1 To LonSteps
-                ThetaLon = LonStepRad * Convert.ToDouble(k - Lonstep - 1)
+                ThetaLon = LonStepRad * (k - Lonstep - 1)
                 XPlaneOld = r * CosThetaLat * Sin(ThetaLon)
                 YPlaneOld = r * SinThetaLat
                 ZPlaneOld = r * CosThetaLat * Cos(ThetaLon)
                 YPlane = YPlaneOld * cy - ZPlaneOld * cz
                 ZPlane = YPlaneOld * cz + ZPlaneOld * cy
-                XPlane = Convert.ToDouble(Width) / 2 + (XPlaneOld * cw - YPlane * cx)
-                YPlane = Convert.ToDouble(Height) / 2 - (XPlaneOld * cx + YPlane * cw)
+                XPlane = Width / 2 + (XPlaneOld * cw - YPlane * cx)
+                YPlane = Height / 2 - (XPlaneOld * cx + YPlane * cw)
 
                 If (k > 0 And ZPlane > 0) Then
                     If (ZPlanePrev > 0) Then
