@@ -5,7 +5,7 @@ Public Class SunGrid
     ''' <summary>
     ''' b0 and p hold the tilt and rotation angles in radians, both set from their sliders.
     ''' </summary>
-    Dim pi As Double, b0 As Double, p As Double, thick As Single, clarity As Double
+    Dim pi As Double, b0 As Double, p As Double, thick As Single
     ''' <summary>
     ''' show_location is a one-shot flag: a click inside the disk sets it, and the next paint clears
     ''' it.
@@ -183,8 +183,7 @@ Public Class SunGrid
     Private Sub visibility_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles visibility.Scroll
         ' visibility spans 10..100, so opacity stays between 0.1 and 1 and the window never fully
         ' vanishes.
-        clarity = Convert.ToDouble(sender.Value) / 100
-        Me.Opacity = clarity
+        Me.Opacity = Convert.ToDouble(sender.Value) / 100
     End Sub
 
     Private Sub rotation_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles rotation.Scroll
